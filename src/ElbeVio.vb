@@ -1600,6 +1600,35 @@ Public Class ElbeVio
         End Try
     End Function
 
+    ''' <summary>
+    ''' Fits the buttons to the control after construction, a resize or a font change. Panel2 gets
+    ''' the width of both buttons side by side, so neither lies over the other, and each button is
+    ''' cut to a triangle pointing away from the other one. A control too narrow for that keeps its
+    ''' split.
+    ''' </summary>
+    Private Sub _MakRgn()
+        Dim _Wid As Integer
+        Dim _Pth As Drawing2D.GraphicsPath
+
+        Try
+            ' ボタン2つ分の幅を右側に確保
+            _Wid = Me._SC.Width - Me._SC.SplitterWidth - Me._B_Dn.Width - Me._B_Up.Width
+            If _Wid >= Me._SC.Panel1MinSize Then Me._SC.SplitterDistance = _Wid
+
+            ' 左向きの三角形
+            _Pth = New Drawing2D.GraphicsPath()
+            _Pth.AddPolygon(New Point() {New Point(0, Me._B_Dn.Height \ 2), New Point(Me._B_Dn.Width, 0), New Point(Me._B_Dn.Width, Me._B_Dn.Height)})
+            Me._B_Dn.Region = New Region(_Pth)
+
+            ' 右向きの三角形
+            _Pth = New Drawing2D.GraphicsPath()
+            _Pth.AddPolygon(New Point() {New Point(0, 0), New Point(Me._B_Up.Width, Me._B_Up.Height \ 2), New Point(0, Me._B_Up.Height)})
+            Me._B_Up.Region = New Region(_Pth)
+        Catch ex As Exception
+            Me._LogOut(ex)
+        End Try
+    End Sub
+
     Private Shared Sub BeginControlUpdate(ByVal control As Control)
 
         ' Reading control.Handle creates the window handle if it does not exist yet.

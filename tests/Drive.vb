@@ -1,0 +1,35 @@
+''' <summary>
+''' Puts an ElbeVio on a shown form and raises its inner controls' own protected On... methods,
+''' so the control's Handles methods run as they do for a user.
+''' </summary>
+Module Drive
+    Function Make(Optional ByVal typ As ElbeVio.EnumInputType = ElbeVio.EnumInputType.数値) As ElbeVio
+        Dim f As New Form With {.ClientSize = New Size(320, 40)}
+        Dim c As New ElbeVio With {.Size = New Size(300, 26)}
+        f.Controls.Add(c)
+        f.Show()
+        If typ <> ElbeVio.EnumInputType.数値 Then c.InputType = typ
+        Application.DoEvents()
+        Return c
+    End Function
+
+    Sub Raise(ByVal target As Object, ByVal name As String, ByVal e As EventArgs)
+        target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
+    End Sub
+
+    ''' <summary>Places the cursor at pos when given, then presses and releases the key.</summary>
+    Sub Key(ByVal c As ElbeVio, ByVal k As Keys, Optional ByVal pos As Integer = -1)
+        If pos >= 0 Then c._TB_UD.SelectionStart = pos
+        Raise(c._TB_UD, "OnKeyDown", New KeyEventArgs(k))
+        Raise(c._TB_UD, "OnKeyUp", New KeyEventArgs(k))
+    End Sub
+
+    Sub Press(ByVal b As Button, ByVal down As Boolean)
+        Raise(b, If(down, "OnMouseDown", "OnMouseUp"), New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+    End Sub
+
+    Sub Click(ByVal b As Button)
+        Press(b, True)
+        Press(b, False)
+    End Sub
+End Module
