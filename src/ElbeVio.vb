@@ -735,8 +735,8 @@ Public Class ElbeVio
             Me._CurPos = Me._TB_UD.SelectionStart
 
             ' With AutoIncrement on in number mode, the step comes from the digit under the cursor
-            ' and overwrites the Increment property. Date stepping takes _Inc, _ZnBase and _ZnMax
-            ' from _ModInc, and _ModInc returns at once when AutoIncrement is off.
+            ' and overwrites the Increment property. Date stepping always takes _Inc, _ZnBase and
+            ' _ZnMax from _ModInc, whatever AutoIncrement is.
             If Me._InpTyp <> EnumInputType.数値 OrElse Me._AutoInc = True Then Me._ModInc()
             If Me._InpTyp = EnumInputType.数値 Then
                 ' 数値モード
@@ -839,7 +839,7 @@ Public Class ElbeVio
                         _Dec = Int(Me._Val / Me._ZnBase) - Int(Me._Val / (Me._ZnBase * 100)) * 100
                     End If
 
-                    If Me._ZnBase > 0 Then
+                    If Me._ZnBase >= 1 Then
                         _Cnt = 1
                     Else
                         _Cnt = 0
@@ -1256,7 +1256,7 @@ Public Class ElbeVio
         Dim _Inc As Decimal = 1
 
         Try
-            If Me._AutoInc = False Then
+            If Me._AutoInc = False AndAlso Me._InpTyp = EnumInputType.数値 Then
                 Return
             End If
 

@@ -32,4 +32,46 @@ Public Class ElbeVioTests
             Assert.False(c._B_Up.Region.IsVisible(15, 5))
         Next
     End Sub
+
+    <Fact>
+    Public Sub TimeFieldsStepDownToZeroThenBorrow()
+        Dim c = Make(ElbeVio.EnumInputType.時分秒)
+        c.Value = 20261216.010001D
+        Key(c, Keys.Down, 7)
+        Assert.Equal("01時00分00秒", c.Text)
+        Key(c, Keys.Down, 7)
+        Assert.Equal("00時59分59秒", c.Text)
+        c.Value = 20261216.010001D
+        Key(c, Keys.Down, 1)
+        Assert.Equal("00時00分01秒", c.Text)
+        Key(c, Keys.Down, 1)
+        Assert.Equal("23時00分01秒", c.Text)
+        Assert.Equal(20261215, c.IntDate)
+
+        c = Make(ElbeVio.EnumInputType.年月日)
+        c.Value = 20000101
+        Key(c, Keys.Down, 9)
+        Assert.Equal("1999年12月31日", c.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AutoIncrementOffStepsDateFieldAndNumberByIncrement()
+        Dim c = Make(ElbeVio.EnumInputType.年月日)
+        c.AutoIncrement = False
+        c.Value = 20000102
+        c._TB_UD.SelectionStart = 9
+        Click(c._B_Up)
+        Assert.Equal("2000年01月03日", c.Text)
+
+        c = Make()
+        c.AutoIncrement = False
+        c.Increment = 5
+        c.Value = 100
+        c._TB_UD.SelectionStart = 1
+        Click(c._B_Up)
+        Assert.Equal(105D, c.Value)
+        Click(c._B_Dn)
+        Click(c._B_Dn)
+        Assert.Equal(95D, c.Value)
+    End Sub
 End Class
