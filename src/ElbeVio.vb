@@ -239,8 +239,7 @@ Public Class ElbeVio
 
         Set(ByVal Value As Decimal)
             ' Number mode clamps to Minimum..Maximum. Date modes only raise values below 0 to 0
-            ' and replace values above 30000000 with the current time read as the digits
-            ' yyyyMMddHHmmss.
+            ' and replace values above 30000000 with the current time in the packed form.
             If Me._InpTyp = EnumInputType.数値 Then
                 If Value < Me._Min Then
                     Value = _Min
@@ -249,7 +248,7 @@ Public Class ElbeVio
                 End If
             Else
                 If Value > 30000000 Then
-                    Value = CDec(Now.ToString("yyyyMMddHHmmss"))
+                    Value = CDec(Now.ToString("yyyyMMddHHmmss")) / 1000000
                 End If
                 If Value < 0 Then
                     Value = 0
@@ -1129,6 +1128,8 @@ Public Class ElbeVio
     ''' the point, are split at the cursor into _Bak (before) and _Sel (from the cursor on);
     ''' separators, the space and unit characters drop out. The new digit string is parsed with
     ''' CDec, and when DecimalPlaces is set the point is put back that many places from the right.
+    ''' In a date mode the digits go back into the packed form; fields the type does not show keep
+    ''' their values.
     ''' </summary>
     Private Sub _DirectInput(ByVal _Key As String)
         Dim _Idx As Integer
@@ -1157,14 +1158,14 @@ Public Class ElbeVio
                 End If
             Next
 
-            ' At the end of the text typing always inserts, which makes entry calculator-like.
-            ' With DecimalPlaces 2, " 0.00" plus 5 gives "0005", then 0.05. Elsewhere, date text
-            ' is always overwritten.
-            If Me._CurPos = Me._Text.Length Then
+            ' In number mode typing at the end of the text always inserts, which makes entry
+            ' calculator-like. With DecimalPlaces 2, " 0.00" plus 5 gives "0005", then 0.05. Date
+            ' text is always overwritten, so a digit typed at its end has nothing to replace.
+            If Me._InpTyp <> EnumInputType.数値 Then
+                _Ins = False
+            ElseIf Me._CurPos = Me._Text.Length Then
                 ' 最後では置き換え
                 _Ins = True
-            ElseIf Me._InpTyp <> EnumInputType.数値 Then
-                _Ins = False
             End If
 
             ' Delete drops the digit at the cursor and Backspace the digit before it. Both act
@@ -1217,10 +1218,17 @@ Public Class ElbeVio
                 Else
                     _Tmp = _Bak + _Key + _Sel.Substring(1)
                 End If
-                ' CDec parses with the current culture, so these strings assume "." is its decimal
-                ' separator.
-                If Me._Dec > 0 Then _Tmp = _Tmp.Insert(_Tmp.Length - Me._Dec, ".")
-                Me._Val = CDec(_Tmp)
+                If Me._InpTyp <> EnumInputType.数値 Then
+                    ' 日付: 表示の数字を yyyyMMddHHmmss の該当位置に戻し、表示されない桁は現在の値のまま
+                    _Str = (Me._Val * 1000000).ToString("00000000000000")
+                    _Idx = {0, 0, 0, 0, 0, 0, 4, 8, 8, 10}(Me._InpTyp)
+                    Me._Val = CDec(_Str.Remove(_Idx, _Tmp.Length).Insert(_Idx, _Tmp)) / 1000000
+                Else
+                    ' CDec parses with the current culture, so these strings assume "." is its
+                    ' decimal separator.
+                    If Me._Dec > 0 Then _Tmp = _Tmp.Insert(_Tmp.Length - Me._Dec, ".")
+                    Me._Val = CDec(_Tmp)
+                End If
             End If
             ' Overwrite moves the cursor to the next digit. Insert leaves _CurPos alone; because
             ' _ValueChange keeps the distance from the right end, the cursor ends up after the new

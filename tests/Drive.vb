@@ -17,9 +17,15 @@ Module Drive
         target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
     End Sub
 
+    ''' <summary>Clicks the text at pos, the control's way to take the cursor.</summary>
+    Sub Place(ByVal c As ElbeVio, ByVal pos As Integer)
+        c._TB_UD.SelectionStart = pos
+        Raise(c._TB_UD, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+    End Sub
+
     ''' <summary>Places the cursor at pos when given, then presses and releases the key.</summary>
     Sub Key(ByVal c As ElbeVio, ByVal k As Keys, Optional ByVal pos As Integer = -1)
-        If pos >= 0 Then c._TB_UD.SelectionStart = pos
+        If pos >= 0 Then Place(c, pos)
         Raise(c._TB_UD, "OnKeyDown", New KeyEventArgs(k))
         Raise(c._TB_UD, "OnKeyUp", New KeyEventArgs(k))
     End Sub

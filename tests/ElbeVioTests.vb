@@ -7,7 +7,7 @@ Public Class ElbeVioTests
         Dim c = Make()
         Dim got As Decimal = -1
         AddHandler c.ValueChanged, Sub(s, e) got = e.Value
-        c._TB_UD.SelectionStart = 1
+        Place(c, 1)
         Click(c._B_Up)
         Assert.Equal(1D, c.Value)
         Assert.Equal(1D, got)
@@ -59,7 +59,7 @@ Public Class ElbeVioTests
         Dim c = Make(ElbeVio.EnumInputType.年月日)
         c.AutoIncrement = False
         c.Value = 20000102
-        c._TB_UD.SelectionStart = 9
+        Place(c, 9)
         Click(c._B_Up)
         Assert.Equal("2000年01月03日", c.Text)
 
@@ -67,11 +67,49 @@ Public Class ElbeVioTests
         c.AutoIncrement = False
         c.Increment = 5
         c.Value = 100
-        c._TB_UD.SelectionStart = 1
+        Place(c, 1)
         Click(c._B_Up)
         Assert.Equal(105D, c.Value)
         Click(c._B_Dn)
         Click(c._B_Dn)
         Assert.Equal(95D, c.Value)
+    End Sub
+    <Fact>
+    Public Sub DigitTypedOverEachDateFieldChangesJustThatDigit()
+        ' 2000-01-02 03:04:05, a 7 typed over the ones digit of each field the type shows
+        Dim was = {2000, 1, 2, 3, 4, 5}
+        For Each typ As ElbeVio.EnumInputType In [Enum].GetValues(GetType(ElbeVio.EnumInputType))
+            If typ = ElbeVio.EnumInputType.数値 Then Continue For
+            Dim c = Make(typ)
+            For Each unit In typ.ToString()
+                c.Value = 20000102.030405D
+                Dim before = c.Text
+                Dim pos = before.IndexOf(unit) - 1
+                Key(c, Keys.D7, pos)
+                Assert.Equal(before.Remove(pos, 1).Insert(pos, "7"), c.Text)
+                Dim want = CType(was.Clone(), Integer())
+                want("年月日時分秒".IndexOf(unit)) = If(unit = "年"c, 2007, 7)
+                Assert.Equal(want, {c.Year, c.Month, c.Day, c.Hour, c.Minute, c.Second})
+                Assert.Equal(want(0) * 10000 + want(1) * 100 + want(2), c.IntDate)
+                Assert.Equal(want(3) * 10000 + want(4) * 100 + want(5), c.IntTime)
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ValueIsHeldToTheRangeOfItsMode()
+        Dim c = Make()
+        c.Maximum = 50
+        c.Minimum = -50
+        c.Value = 60
+        Assert.Equal(50D, c.Value)
+        c.Value = -60
+        Assert.Equal(-50D, c.Value)
+
+        c = Make(ElbeVio.EnumInputType.年月日)
+        c.Value = 40000000
+        Assert.Equal(Today.ToString("yyyy年MM月dd日"), c.Text)
+        c.Value = -1
+        Assert.Equal(0D, c.Value)
     End Sub
 End Class
