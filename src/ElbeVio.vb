@@ -1793,14 +1793,14 @@ Public Class ElbeVio
                 Me._TB_UD.SelectionStart = Me._CurPos
                 Me._ValueChange()
                 e.Handled = True
-            ElseIf e.KeyCode = Keys.Prior Then
+            ElseIf e.KeyCode = Keys.Next Then
                 ' 最小値へ
                 If Me._InpTyp = EnumInputType.数値 Then
                     Me._Val = Me._Min
                     Me._ValueChange()
                 End If
                 e.Handled = True
-            ElseIf e.KeyCode = Keys.Next Then
+            ElseIf e.KeyCode = Keys.Prior Then
                 ' 最大値へ
                 If Me._InpTyp = EnumInputType.数値 Then
                     Me._Val = Me._Max

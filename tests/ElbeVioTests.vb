@@ -112,4 +112,20 @@ Public Class ElbeVioTests
         c.Value = -1
         Assert.Equal(0D, c.Value)
     End Sub
+
+    <Fact>
+    Public Sub PageUpGoesToMaximumAndPageDownToMinimumAsTheMenuSays()
+        Dim c = Make()
+        c.Value = 5
+        Key(c, Keys.PageUp)
+        Assert.Equal(c.Maximum, c.Value)
+        Key(c, Keys.PageDown)
+        Assert.Equal(c.Minimum, c.Value)
+
+        c = Make(ElbeVio.EnumInputType.年月日)
+        c.Value = 20000102
+        Key(c, Keys.PageUp)
+        Key(c, Keys.PageDown)
+        Assert.Equal(20000102D, c.Value)
+    End Sub
 End Class
