@@ -38,4 +38,24 @@ Module Drive
         Press(b, True)
         Press(b, False)
     End Sub
+
+    ''' <summary>Runs the message loop for ms milliseconds, so the timers' steps arrive.</summary>
+    Sub Pump(ByVal ms As Integer)
+        Dim sw = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+    End Sub
+
+    ''' <summary>Runs body under the invariant culture, which CDec and the number formats read.</summary>
+    Sub Invariant(ByVal body As Action)
+        Dim was = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+        Try
+            body()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = was
+        End Try
+    End Sub
 End Module
