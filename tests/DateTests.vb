@@ -3,10 +3,6 @@
 ''' </summary>
 Public Class DateTests
 
-    Private Shared Function DateTypes() As IEnumerable(Of ElbeVio.EnumInputType)
-        Return [Enum].GetValues(GetType(ElbeVio.EnumInputType)).Cast(Of ElbeVio.EnumInputType)().Skip(1)
-    End Function
-
     <Fact>
     Public Sub EachDateTypeLoadsNowWithItsLayoutDateMenuAndTooltips()
         For Each typ In DateTypes()

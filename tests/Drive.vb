@@ -23,6 +23,11 @@ Module Drive
         Raise(c._TB_UD, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
     End Sub
 
+    ''' <summary>The nine date/time types, every input type but 数値.</summary>
+    Function DateTypes() As IEnumerable(Of ElbeVio.EnumInputType)
+        Return [Enum].GetValues(GetType(ElbeVio.EnumInputType)).Cast(Of ElbeVio.EnumInputType)().Skip(1)
+    End Function
+
     ''' <summary>Places the cursor at pos when given, then presses and releases the key.</summary>
     Sub Key(ByVal c As ElbeVio, ByVal k As Keys, Optional ByVal pos As Integer = -1)
         If pos >= 0 Then Place(c, pos)

@@ -78,8 +78,7 @@ Public Class ElbeVioTests
     Public Sub DigitTypedOverEachDateFieldChangesJustThatDigit()
         ' 2000-01-02 03:04:05, a 7 typed over the ones digit of each field the type shows
         Dim was = {2000, 1, 2, 3, 4, 5}
-        For Each typ As ElbeVio.EnumInputType In [Enum].GetValues(GetType(ElbeVio.EnumInputType))
-            If typ = ElbeVio.EnumInputType.数値 Then Continue For
+        For Each typ In DateTypes()
             Dim c = Make(typ)
             For Each unit In typ.ToString()
                 c.Value = 20000102.030405D
