@@ -764,7 +764,10 @@ Public Class ElbeVio
                         ' 他の桁で繰り上がり無し
                         If Me._Inc >= 1 AndAlso Not Me._DateChk(Me._Val + Me._Inc) Then
                             If Int(Me._Val Mod 100) = 31 Then
-                                Me._Val = Me._Val - 1
+                                ' 31日は移動先の月末まで戻す (2月は28日か29日)
+                                Do
+                                    Me._Val = Me._Val - 1
+                                Loop Until Int(Me._Val Mod 100) = 28 OrElse Me._DateChk(Me._Val + Me._Inc)
                             Else
                                 Me._DateErr = True
                             End If
@@ -849,7 +852,10 @@ Public Class ElbeVio
                     If _Dec >= _Cnt + Me._Inc / Me._ZnBase Then
                         If Me._Inc >= 1 AndAlso Not Me._DateChk(Me._Val - Me._Inc) Then
                             If Int(Me._Val Mod 100) = 31 Then
-                                Me._Val = Me._Val - 1
+                                ' 31日は移動先の月末まで戻す (2月は28日か29日)
+                                Do
+                                    Me._Val = Me._Val - 1
+                                Loop Until Int(Me._Val Mod 100) = 28 OrElse Me._DateChk(Me._Val - Me._Inc)
                             Else
                                 Me._DateErr = True
                             End If

@@ -56,6 +56,14 @@ Public Class DateTests
         Assert.Equal("2000年05月01日12時00分00秒", c.Text)
         c._TB_UD.Select(0, 1)
         Assert.NotEqual(Color.Red.ToArgb(), c._TB_UD.SelectionColor.ToArgb())
+
+        ' 31日からの月送り、1日からの日戻しは移動先の月末
+        c.Value = 20010131.120000D
+        Key(c, Keys.Up, 6)
+        Assert.Equal("2001年02月28日12時00分00秒", c.Text)
+        c.Value = 20000301.120000D
+        Key(c, Keys.Down, 9)
+        Assert.Equal("2000年02月29日12時00分00秒", c.Text)
     End Sub
 
     <Fact>
