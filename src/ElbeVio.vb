@@ -1135,7 +1135,7 @@ Public Class ElbeVio
     ''' separators, the space and unit characters drop out. The new digit string is parsed with
     ''' CDec, and when DecimalPlaces is set the point is put back that many places from the right.
     ''' In a date mode the digits go back into the packed form; fields the type does not show keep
-    ''' their values.
+    ''' their values. In number mode the result is held to Minimum..Maximum.
     ''' </summary>
     Private Sub _DirectInput(ByVal _Key As String)
         Dim _Idx As Integer
@@ -1198,9 +1198,10 @@ Public Class ElbeVio
                 End If
             ElseIf Me._InpTyp = EnumInputType.数値 AndAlso _Key = "-" Then
                 ' This only adds a minus sign; a second "-" does nothing. F5 and the menu flip the
-                ' sign.
+                ' sign. The sign goes before the display's digits, and the point is put back as for
+                ' Delete and Backspace.
                 If Me._Text.Contains("-") = False Then
-                    _Tmp = "-" + Me._Val.ToString
+                    _Tmp = "-" + _Bak + _Sel
                     If Me._Dec > 0 AndAlso Not _Tmp.Contains(".") Then
                         _Tmp = _Tmp.Insert(_Tmp.Length - Me._Dec, ".")
                     End If
@@ -1236,6 +1237,8 @@ Public Class ElbeVio
                     Me._Val = CDec(_Tmp)
                 End If
             End If
+            ' 数値モードは最小値から最大値の範囲に収める
+            If Me._InpTyp = EnumInputType.数値 Then Me._Val = Math.Min(Math.Max(Me._Val, Me._Min), Me._Max)
             ' Overwrite moves the cursor to the next digit. Insert leaves _CurPos alone; because
             ' _ValueChange keeps the distance from the right end, the cursor ends up after the new
             ' digit.
@@ -1892,6 +1895,7 @@ Public Class ElbeVio
                 If Me._CurPos < 0 Then Me._CurPos = 0
                 ' Steps once more when the cursor lands on a non-digit or the point.
                 If Me._NumChk(Me._Text.Substring(Me._CurPos, 1)) = False OrElse Me._Text.Substring(Me._CurPos, 1) = "." Then Me._CurPos -= 1
+                If Me._CurPos < 0 Then Me._CurPos = 0
                 Me._TB_UD.SelectionStart = Me._CurPos
                 Me._ValueChange()
                 e.Handled = True

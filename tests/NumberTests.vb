@@ -122,6 +122,9 @@ Public Class NumberTests
         Assert.False(c.InsertMode)
         Key(c, Keys.D7, c.Text.Length)
         Assert.Equal(15937D, c.Value)
+        c.Maximum = 99999
+        Key(c, Keys.D1)
+        Assert.Equal(99999D, c.Value)
     End Sub
 
     <Fact>
@@ -134,6 +137,9 @@ Public Class NumberTests
                 Assert.Equal(0.05D, c.Value)
                 Key(c, Keys.D7)
                 Assert.Equal(0.57D, c.Value)
+                c.Value = 1234
+                Key(c, Keys.OemMinus)
+                Assert.Equal(-1234D, c.Value)
 
                 ' With DecimalPlaces 0 the point inserts, or overwrites the digit at the cursor.
                 c = Make()
