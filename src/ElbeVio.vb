@@ -1952,6 +1952,8 @@ Public Class ElbeVio
     Private Sub _TimDelay_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _TimDelay.Elapsed
 
         Try
+            ' MouseUp が先に止めたタイマーの、待ち行列に残った呼び出しは捨てる
+            If Me._TimDelay.Enabled = False Then Return
             Me._TimDelay.Stop()
             Me._TimCalc.Start()
         Catch ex As Exception
@@ -1962,7 +1964,9 @@ Public Class ElbeVio
     Private Sub _TimCalc_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _TimCalc.Elapsed
         Try
             ' The timer is stopped during the step and restarted after, so ticks cannot queue up
-            ' when a step takes longer than the interval.
+            ' when a step takes longer than the interval. A tick queued before MouseUp stopped the
+            ' timer is dropped.
+            If Me._TimCalc.Enabled = False Then Return
             Me._TimCalc.Stop()
             If Me._Tgt = 1 Then
                 Me._ValueUp("Timer")

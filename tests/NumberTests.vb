@@ -52,11 +52,19 @@ Public Class NumberTests
         Pump(300)
         Assert.Equal(1D, c.Value)
         Pump(900)
+        ' 離す前に溜まったタイマーの呼び出しは、離した後で値を進めない
+        Threading.Thread.Sleep(250)
         Press(c._B_Up, False)
         Dim held = c.Value
         Assert.True(held >= 3D, held.ToString)
         Pump(400)
         Assert.Equal(held, c.Value)
+
+        Press(c._B_Up, True)
+        Threading.Thread.Sleep(600)
+        Press(c._B_Up, False)
+        Pump(400)
+        Assert.Equal(held + 1D, c.Value)
     End Sub
 
     <Fact>
