@@ -724,9 +724,8 @@ Public Class ElbeVio
 
 #Region " 独自メソッド "
     Private Sub _ValueUp(ByVal _Src As String)
-        ' This local shadows the decimal-places field _Dec for the whole method. Here it holds the
-        ' current value of the field being stepped.
-        Dim _Dec As Decimal
+        ' _ZnVal holds the current value of the field being stepped.
+        Dim _ZnVal As Decimal
         Dim _Tmp As Decimal
 
         Try
@@ -752,15 +751,15 @@ Public Class ElbeVio
                     ' The year field is everything above 10000. Lower fields take two digits. With
                     ' _ZnBase 100 and _Val 20000102.030405, 200001 - 2000*100 gives month 1.
                     If Me._ZnBase >= 10000 Then
-                        _Dec = Int(Me._Val / Me._ZnBase)
+                        _ZnVal = Int(Me._Val / Me._ZnBase)
                     Else
-                        _Dec = Int(Me._Val / Me._ZnBase) - Int(Me._Val / (Me._ZnBase * 100)) * 100
+                        _ZnVal = Int(Me._Val / Me._ZnBase) - Int(Me._Val / (Me._ZnBase * 100)) * 100
                     End If
                     Me._DateErr = False
                     ' _Inc / _ZnBase is the number of field units one step adds, 10 when the
                     ' cursor is on a tens digit. The step fits if the field stays at or below
                     ' _ZnMax: month 2 plus 10 months gives 12 and fits, month 3 does not.
-                    If _Dec <= Me._ZnMax - Me._Inc / Me._ZnBase Then
+                    If _ZnVal <= Me._ZnMax - Me._Inc / Me._ZnBase Then
                         ' 他の桁で繰り上がり無し
                         If Me._Inc >= 1 AndAlso Not Me._DateChk(Me._Val + Me._Inc) Then
                             If Int(Me._Val Mod 100) = 31 Then
@@ -781,9 +780,9 @@ Public Class ElbeVio
                         ' the next field up by multiplying _Inc and _ZnBase by 100. Month 12 plus
                         ' one month becomes month 1, and the next pass adds a year.
                         If Me._ZnBase >= 1 Then
-                            Me._Val = Me._Val - (_Dec - 1) * Me._ZnBase
+                            Me._Val = Me._Val - (_ZnVal - 1) * Me._ZnBase
                         Else
-                            Me._Val = Me._Val - _Dec * Me._ZnBase
+                            Me._Val = Me._Val - _ZnVal * Me._ZnBase
                         End If
                         Me._Inc = Me._ZnBase * 100
                         Me._ZnBase = Me._ZnBase * 100
@@ -813,8 +812,8 @@ Public Class ElbeVio
     End Sub
 
     Private Sub _ValueDown(ByVal _Src As String)
-        Dim _Cnt As Decimal
-        Dim _Dec As Decimal
+        Dim _ZnMin As Decimal
+        Dim _ZnVal As Decimal
         Dim _Tmp As Decimal
 
         Try
@@ -836,20 +835,20 @@ Public Class ElbeVio
                 ' 時刻モード
                 Do While True
                     If Me._ZnBase >= 10000 Then
-                        _Dec = Int(Me._Val / Me._ZnBase)
+                        _ZnVal = Int(Me._Val / Me._ZnBase)
                     Else
-                        _Dec = Int(Me._Val / Me._ZnBase) - Int(Me._Val / (Me._ZnBase * 100)) * 100
+                        _ZnVal = Int(Me._Val / Me._ZnBase) - Int(Me._Val / (Me._ZnBase * 100)) * 100
                     End If
 
                     If Me._ZnBase >= 1 Then
-                        _Cnt = 1
+                        _ZnMin = 1
                     Else
-                        _Cnt = 0
+                        _ZnMin = 0
                     End If
                     Me._DateErr = False
-                    ' The step fits when the field keeps at least _Cnt after losing _Inc / _ZnBase
+                    ' The step fits when the field keeps at least _ZnMin after losing _Inc / _ZnBase
                     ' units.
-                    If _Dec >= _Cnt + Me._Inc / Me._ZnBase Then
+                    If _ZnVal >= _ZnMin + Me._Inc / Me._ZnBase Then
                         If Me._Inc >= 1 AndAlso Not Me._DateChk(Me._Val - Me._Inc) Then
                             If Int(Me._Val Mod 100) = 31 Then
                                 ' 31日は移動先の月末まで戻す (2月は28日か29日)
@@ -867,7 +866,7 @@ Public Class ElbeVio
                         ' On underflow the field is set to _ZnMax, and the loop borrows one unit
                         ' from the next field up. Month 1 minus one month becomes month 12, and
                         ' the next pass takes away a year.
-                        Me._Val = Me._Val - (_Dec - Me._ZnMax) * Me._ZnBase
+                        Me._Val = Me._Val - (_ZnVal - Me._ZnMax) * Me._ZnBase
                         Me._Inc = Me._ZnBase * 100
                         Me._ZnBase = Me._ZnBase * 100
 
