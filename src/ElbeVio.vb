@@ -1847,7 +1847,7 @@ Public Class ElbeVio
             ElseIf e.KeyCode = Keys.F11 Then
                 If Me._InpTyp <> EnumInputType.数値 Then
                     ' 今日の日付へ
-                    Me._Val = CDec(CInt(Today.Year * 10000 + Today.Month * 100 + Today.Day)) + (Me._Val Mod 1)
+                    Me._Val = Today.Year * 10000 + Today.Month * 100 + Today.Day + (Me._Val Mod 1)
                     Me._ValueChange()
                 End If
                 e.Handled = True
@@ -2129,7 +2129,7 @@ Public Class ElbeVio
     Private Sub _MI_Today_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _MI_Today.Click
         Try
             ' 今日の日付へ
-            Me._Val = CDec(CInt(Today.Year * 10000 + Today.Month * 100 + Today.Day)) + (Me._Val Mod 1)
+            Me._Val = Today.Year * 10000 + Today.Month * 100 + Today.Day + (Me._Val Mod 1)
             Me._ValueChange()
         Catch ex As Exception
             Me._LogOut(ex)
