@@ -726,7 +726,6 @@ Public Class ElbeVio
     Private Sub _ValueUp(ByVal _Src As String)
         ' _ZnVal holds the current value of the field being stepped.
         Dim _ZnVal As Decimal
-        Dim _Tmp As Decimal
 
         Try
             ' カーソル位置の取得
@@ -788,18 +787,17 @@ Public Class ElbeVio
                         Me._ZnBase = Me._ZnBase * 100
 
                         ' 各桁の最大値の設定
-                        _Tmp = Me._ZnBase
-                        If _Tmp = 10000 Then
+                        If Me._ZnBase = 10000 Then
                             Me._ZnMax = 3000
-                        ElseIf _Tmp = 100 Then
+                        ElseIf Me._ZnBase = 100 Then
                             Me._ZnMax = 12
-                        ElseIf _Tmp = 1 Then
+                        ElseIf Me._ZnBase = 1 Then
                             Me._ZnMax = 31
-                        ElseIf _Tmp = 0.01D Then
+                        ElseIf Me._ZnBase = 0.01D Then
                             Me._ZnMax = 23
-                        ElseIf _Tmp = 0.0001D Then
+                        ElseIf Me._ZnBase = 0.0001D Then
                             Me._ZnMax = 59
-                        ElseIf _Tmp = 0.000001D Then
+                        ElseIf Me._ZnBase = 0.000001D Then
                             Me._ZnMax = 59
                         End If
                     End If
@@ -814,7 +812,6 @@ Public Class ElbeVio
     Private Sub _ValueDown(ByVal _Src As String)
         Dim _ZnMin As Decimal
         Dim _ZnVal As Decimal
-        Dim _Tmp As Decimal
 
         Try
             ' カーソル位置の取得
@@ -871,18 +868,17 @@ Public Class ElbeVio
                         Me._ZnBase = Me._ZnBase * 100
 
                         ' 各桁の最大値の設定
-                        _Tmp = Me._ZnBase
-                        If _Tmp = 10000 Then
+                        If Me._ZnBase = 10000 Then
                             Me._ZnMax = 3000
-                        ElseIf _Tmp = 100 Then
+                        ElseIf Me._ZnBase = 100 Then
                             Me._ZnMax = 12
-                        ElseIf _Tmp = 1 Then
+                        ElseIf Me._ZnBase = 1 Then
                             Me._ZnMax = 31
-                        ElseIf _Tmp = 0.01D Then
+                        ElseIf Me._ZnBase = 0.01D Then
                             Me._ZnMax = 23
-                        ElseIf _Tmp = 0.0001D Then
+                        ElseIf Me._ZnBase = 0.0001D Then
                             Me._ZnMax = 59
-                        ElseIf _Tmp = 0.000001D Then
+                        ElseIf Me._ZnBase = 0.000001D Then
                             Me._ZnMax = 59
                         End If
                     End If
@@ -1250,10 +1246,9 @@ Public Class ElbeVio
     End Sub
 
     Private Sub _StatusChange()
-        Dim _e As New EventArgs
         Try
             ' Exceptions from StatusChanged handlers are logged here and not passed to the caller.
-            RaiseEvent StatusChanged(Me, _e)
+            RaiseEvent StatusChanged(Me, New EventArgs)
         Catch ex As Exception
             Me._LogOut(ex)
         End Try
